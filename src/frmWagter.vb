@@ -275,7 +275,7 @@ Public Class frmWagter
 
     Private Sub Button2_Click(sender As System.Object, e As System.EventArgs) Handles Button2.Click
         My.Computer.Clipboard.SetText(txtReport.Text)
-        MsgBox("The Report code has been copied to the clipboard." & Chr(13) & Chr(10) & "Email this code to activation@licensing.example to receive a Return code for activation", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "ZALMETIX")
+        MsgBox("The Report code has been copied to the clipboard." & vbCrLf & "Email this code to activation@licensing.example to receive a Return code for activation", MsgBoxStyle.Information + MsgBoxStyle.OkOnly, "ZALMETIX")
     End Sub
 
     Private Sub Button3_Click(sender As System.Object, e As System.EventArgs) Handles Button3.Click
